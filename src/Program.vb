@@ -1,0 +1,14 @@
+Friend Module Program
+    <STAThread()>
+    Public Sub Main()
+        Dim createdNew As Boolean = False
+        ' createdNew comes back False when this named mutex already exists, meaning another copy
+        ' runs.
+        Dim md As New System.Threading.Mutex(True, "VelbeFen", createdNew)
+        If Not createdNew Then
+            Application.Run(New RunExit)
+        Else
+            Application.Run(New MainForm)
+        End If
+    End Sub
+End Module
