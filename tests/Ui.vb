@@ -1,0 +1,92 @@
+Imports System.Reflection
+Imports System.Threading
+
+' Drives the program's forms from a test: each form runs its own message loop on an STA thread, as
+' Program.Main runs it, and the message boxes it shows are read and closed here.
+Friend Module Ui
+    ' A child process runs the program for the jobs that end it with Environment.Exit.
+    <STAThread()>
+    Function Main(args As String()) As Integer
+        ' A crash must not pass for the program's own exit code 1.
+        AddHandler AppDomain.CurrentDomain.UnhandledException, Sub() Environment.Exit(3)
+        If args(0) = "second" Then
+            Start(AddressOf Program.Main)
+            WaitForm(Of MainForm)()
+            OnForm(Of RunExit)(Sub(f) f.Button1.PerformClick())
+            Program.Main()
+        Else
+            OnForm(Of MainForm)(Sub(f)
+                                    If args(0) = "menu" Then
+                                        f.MenuItem9.PerformClick()
+                                    Else
+                                        ' The form's own key handling hands Esc to its CancelButton.
+                                        GetType(Form).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Keys.Escape})
+                                    End If
+                                End Sub)
+            Program.Main()
+        End If
+        Return 0
+    End Function
+
+    Function RunChild(mode As String) As Integer
+        Dim child = Process.Start(New ProcessStartInfo("mono", """" & New Uri(GetType(Ui).Assembly.CodeBase).LocalPath & """ " & mode) With {.UseShellExecute = False})
+        Assert.True(child.WaitForExit(60000), "the program did not end")
+        Return child.ExitCode
+    End Function
+
+    Function Start(body As ThreadStart) As Thread
+        Dim t As New Thread(body) With {.IsBackground = True}
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        Return t
+    End Function
+
+    Function OpenMain() As MainForm
+        Start(Sub() Application.Run(New MainForm))
+        Return WaitForm(Of MainForm)()
+    End Function
+
+    Sub CloseForm(f As Form)
+        f.Invoke(New MethodInvoker(AddressOf f.Close))
+    End Sub
+
+    ' Runs act on the form's own thread once a form of type T is open.
+    Sub OnForm(Of T As Form)(act As Action(Of T))
+        Start(Sub()
+                  Dim f = WaitForm(Of T)()
+                  f.Invoke(act, f)
+              End Sub)
+    End Sub
+
+    Function WaitForm(Of T As Form)(Optional except As Form = Nothing) As T
+        For i = 1 To 600
+            Try
+                For Each f As Form In Application.OpenForms
+                    If TypeOf f Is T AndAlso f IsNot except AndAlso f.IsHandleCreated AndAlso f.Visible Then Return CType(f, T)
+                Next
+            Catch e As InvalidOperationException
+            End Try
+            Thread.Sleep(100)
+        Next
+        Throw New TimeoutException(GetType(T).Name & " did not open")
+    End Function
+
+    ' Waits for the next message box, closes it and gives back its text.
+    Function CloseMessage() As String
+        Dim boxType = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)
+        For i = 1 To 600
+            Try
+                For Each f As Form In Application.OpenForms
+                    If f.GetType() Is boxType AndAlso f.IsHandleCreated AndAlso f.Visible Then
+                        Dim text = CStr(boxType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                        CloseForm(f)
+                        Return text
+                    End If
+                Next
+            Catch e As InvalidOperationException
+            End Try
+            Thread.Sleep(100)
+        Next
+        Throw New TimeoutException("no message box")
+    End Function
+End Module
