@@ -26,9 +26,11 @@ Module SqlServerStub
     ' The system databases, a sample one and two user ones, each file records followed by free space.
     Sub Seed()
         Directory.CreateDirectory(Data)
+        Dim records(16383) As Byte
+        For i = 0 To 8191
+            records(i) = CByte(i Mod 255 + 1)
+        Next
         For Each db In {"master", "model", "msdb", "tempdb", "pubs", "Sales", "Stock"}
-            Dim records(16383) As Byte
-            For i = 0 To 8191 : records(i) = CByte(i Mod 255 + 1) : Next
             File.WriteAllBytes(Path.Combine(Data, db & ".mdf"), records)
             File.WriteAllBytes(Path.Combine(Data, db & "_log.ldf"), records)
         Next

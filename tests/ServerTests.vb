@@ -1,6 +1,4 @@
-Imports System.IO
 Imports System.Reflection
-Imports System.Threading
 
 ' The login and clear-log jobs against the SQL Server stand-in that run.sh starts on port 1433, whose
 ' data folder RENMETIA_DATA names: each test writes the databases it needs there.

@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Threading
 
 ' Drives the program's forms from a test: each form runs its own message loop on an STA thread, as
 ' Program.Main runs it, and the message boxes it shows are read and closed here.
@@ -34,12 +33,11 @@ Friend Module Ui
         Return child.ExitCode
     End Function
 
-    Function Start(body As ThreadStart) As Thread
+    Sub Start(body As ThreadStart)
         Dim t As New Thread(body) With {.IsBackground = True}
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
-        Return t
-    End Function
+    End Sub
 
     Function OpenMain() As MainForm
         Start(Sub() Application.Run(New MainForm))
@@ -58,11 +56,12 @@ Friend Module Ui
               End Sub)
     End Sub
 
-    Function WaitForm(Of T As Form)(Optional except As Form = Nothing) As T
+    ' Waits for an open form of type T (that fits match, where given).
+    Function WaitForm(Of T As Form)(Optional match As Func(Of Form, Boolean) = Nothing) As T
         For i = 1 To 600
             Try
                 For Each f As Form In Application.OpenForms
-                    If TypeOf f Is T AndAlso f IsNot except AndAlso f.IsHandleCreated AndAlso f.Visible Then Return CType(f, T)
+                    If TypeOf f Is T AndAlso f.IsHandleCreated AndAlso f.Visible AndAlso (match Is Nothing OrElse match(f)) Then Return CType(f, T)
                 Next
             Catch e As InvalidOperationException
             End Try
@@ -74,19 +73,9 @@ Friend Module Ui
     ' Waits for the next message box, closes it and gives back its text.
     Function CloseMessage() As String
         Dim boxType = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)
-        For i = 1 To 600
-            Try
-                For Each f As Form In Application.OpenForms
-                    If f.GetType() Is boxType AndAlso f.IsHandleCreated AndAlso f.Visible Then
-                        Dim text = CStr(boxType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-                        CloseForm(f)
-                        Return text
-                    End If
-                Next
-            Catch e As InvalidOperationException
-            End Try
-            Thread.Sleep(100)
-        Next
-        Throw New TimeoutException("no message box")
+        Dim box = WaitForm(Of Form)(Function(f) f.GetType() Is boxType)
+        Dim text = CStr(boxType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+        CloseForm(box)
+        Return text
     End Function
 End Module
