@@ -67,13 +67,14 @@ Public Class ServerTests
 
     <Fact>
     Sub ClearingEmptiesTheChosenLogAndShrinksItsDatabase()
-        Arrange("Sales", "Stock")
+        ' "]" in a name must reach the server quoted as "]]".
+        Arrange("Sales", "Stock]1")
         Dim f = Ui.OpenMain()
         LogIn(f)
         f.Invoke(Sub() f.SqlList.SelectedIndex = 1)
         Assert.Equal("成功!日志清除完毕!", ClearLog(f))
-        Assert.Equal(0, New FileInfo(Path.Combine(Data, "Stock_log.ldf")).Length)
-        Assert.Equal(8192, New FileInfo(Path.Combine(Data, "Stock.mdf")).Length)
+        Assert.Equal(0, New FileInfo(Path.Combine(Data, "Stock]1_log.ldf")).Length)
+        Assert.Equal(8192, New FileInfo(Path.Combine(Data, "Stock]1.mdf")).Length)
         Assert.Equal(16384, New FileInfo(Path.Combine(Data, "Sales_log.ldf")).Length)
         Assert.False(CBool(f.Invoke(Function() f.Button2.Enabled)))
         Ui.CloseForm(f)
