@@ -26,6 +26,7 @@ cat > "$k/kdc.conf" <<END
   key_stash_file = $k/stash
  }
 END
+PATH=$PATH:/usr/sbin
 export KRB5_CONFIG=$k/krb5.conf KRB5_KDC_PROFILE=$k/kdc.conf KRB5CCNAME=FILE:$k/ccache KRB5_KTNAME=FILE:$k/sql.keytab
 kdb5_util create -s -r LOGTOOL.TEST -P "$(head -c 16 /dev/urandom | base64)" >/dev/null 2>&1
 kadmin.local -q "addprinc -pw throwaway $(id -un)" >/dev/null 2>&1
