@@ -30,7 +30,12 @@ Public Class ServerTests
                      End Sub)
         End If
         f.BeginInvoke(New MethodInvoker(AddressOf f.Button1.PerformClick))
-        Return Ui.CloseMessage()
+        Dim message = Ui.CloseMessage()
+        ' The handler goes on after its message box, and turns Button1 on again when it ends.
+        Do Until CBool(f.Invoke(Function() f.Button1.Enabled))
+            Thread.Sleep(50)
+        Loop
+        Return message
     End Function
 
     ' Clicks 清理日志文件, closes its warning, and gives back ClearRun's message once its thread ends.
