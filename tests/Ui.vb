@@ -12,7 +12,6 @@ Friend Module Ui
             Start(AddressOf Program.Main)
             WaitForm(Of MainForm)()
             OnForm(Of RunExit)(Sub(f) f.Button1.PerformClick())
-            Program.Main()
         Else
             OnForm(Of MainForm)(Sub(f)
                                     If args(0) = "menu" Then
@@ -22,8 +21,8 @@ Friend Module Ui
                                         GetType(Form).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Keys.Escape})
                                     End If
                                 End Sub)
-            Program.Main()
         End If
+        Program.Main()
         Return 0
     End Function
 
