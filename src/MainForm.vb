@@ -87,12 +87,16 @@ Public Class MainForm
 
     Private Sub ClearRun()
         ' The connection string is rebuilt from the current controls, so host or login edits made
-        ' after listing apply here.
-        If sqlyw.Checked = True Then
-            SqlConn = String.Format(SqlConns, sqlhost.Text)
-        Else
-            SqlConn = String.Format(SqlConnFormat, sqlhost.Text, sqluser.Text, sqlpass.Text)
-        End If
+        ' after listing apply here. The controls are read on the form's own thread.
+        Dim DbName As String = Nothing
+        Me.Invoke(New MethodInvoker(Sub()
+                                        If sqlyw.Checked = True Then
+                                            SqlConn = String.Format(SqlConns, sqlhost.Text)
+                                        Else
+                                            SqlConn = String.Format(SqlConnFormat, sqlhost.Text, sqluser.Text, sqlpass.Text)
+                                        End If
+                                        DbName = SqlList.Text
+                                    End Sub))
         Dim sqlc As New SqlConnection(SqlConn)
         Dim sqlcom As New SqlCommand()
         sqlcom.Connection = sqlc
@@ -102,8 +106,8 @@ Public Class MainForm
         sqlcom.CommandTimeout = 99999
         ' Doubling "]" keeps a name that contains "]" inside the bracketed identifier, so "a]b"
         ' becomes "[a]]b]".
-        sqlcom.CommandText = "BACKUP LOG [" & SqlList.Text.Replace("]", "]]") & _
-        "] WITH NO_LOG;DBCC SHRINKDATABASE ([" & SqlList.Text.Replace("]", "]]") & "],0);"
+        sqlcom.CommandText = "BACKUP LOG [" & DbName.Replace("]", "]]") & _
+        "] WITH NO_LOG;DBCC SHRINKDATABASE ([" & DbName.Replace("]", "]]") & "],0);"
         Try
             sqlcom.Connection.Open()
             sqlcom.ExecuteNonQuery()
@@ -112,8 +116,8 @@ Public Class MainForm
         Catch eP As Exception
             MessageBox.Show("数据库清理日志失败,错误信息:" & eP.Message.ToString())
             ' Button2 is enabled again only on failure. After success it stays off until a new
-            ' login lists databases.
-            Button2.Enabled = True
+            ' login lists databases. It is changed on the form's own thread.
+            Me.Invoke(New MethodInvoker(Sub() Button2.Enabled = True))
         End Try
         sqlc.Dispose()
         sqlcom.Dispose()

@@ -101,9 +101,13 @@ Public Class ServerTests
         Arrange("Sales")
         Dim f = Ui.OpenMain()
         LogIn(f)
+        ' The button may be changed only on the form's own thread.
+        Dim offThread = False
+        AddHandler f.Button2.EnabledChanged, Sub() offThread = offThread Or f.InvokeRequired
         File.Delete(Path.Combine(Data, "Sales.mdf"))
         Assert.StartsWith("数据库清理日志失败,错误信息:Database 'Sales' does not exist.", ClearLog(f))
         Assert.True(CBool(f.Invoke(Function() f.Button2.Enabled)))
+        Assert.False(offThread)
         Ui.CloseForm(f)
     End Sub
 End Class
