@@ -10,5 +10,7 @@ Friend Module Program
         Else
             Application.Run(New MainForm)
         End If
+        ' Keeps md alive while a form runs, so the collector does not release the mutex early.
+        GC.KeepAlive(md)
     End Sub
 End Module
