@@ -36,21 +36,22 @@ Public Class MainForm
         End If
         SqlList.Items.Clear()
         Try
-            Dim sqlc As New SqlConnection(SqlConn)
-            Dim SqlComm As New SqlCommand("select name from master..sysdatabases order by name asc", sqlc)
-            sqlc.Open()
-            sqlc.ChangeDatabase("master")
-            Dim SqlR As SqlDataReader = SqlComm.ExecuteReader()
-            Dim Names As String
-            Do While SqlR.Read()
-                Names = SqlR("name")
-                If Not Names Is Nothing Then
-                    ' System and sample databases are left out of the list.
-                    If Names = "master" Or Names = "msdb" Or Names = "tempdb" Or Names = "model" Or Names = "Northwind" Or Names = "pubs" Then Else SqlList.Items.Add(Names)
-                End If
-            Loop
-            sqlc.Close()
-            SqlComm.Dispose()
+            Using sqlc As New SqlConnection(SqlConn)
+                Dim SqlComm As New SqlCommand("select name from master..sysdatabases order by name asc", sqlc)
+                sqlc.Open()
+                sqlc.ChangeDatabase("master")
+                Dim SqlR As SqlDataReader = SqlComm.ExecuteReader()
+                Dim Names As String
+                Do While SqlR.Read()
+                    Names = SqlR("name")
+                    If Not Names Is Nothing Then
+                        ' System and sample databases are left out of the list.
+                        If Names = "master" Or Names = "msdb" Or Names = "tempdb" Or Names = "model" Or Names = "Northwind" Or Names = "pubs" Then Else SqlList.Items.Add(Names)
+                    End If
+                Loop
+                sqlc.Close()
+                SqlComm.Dispose()
+            End Using
             SqlList.Enabled = True
             If SqlList.Items.Count > 0 Then
                 SqlList.SelectedIndex = 0
