@@ -21,7 +21,7 @@ Public Class MainForm
     Dim SqlConns As String = "Persist Security Info=False;Integrated Security=SSPI;server={0};"
     Dim SqlConnFormat As String = "Server={0};User id={1};Pwd={2};"
     Dim SqlConn As String = "Server={0};User id={1};Pwd={2};"
-    Dim Threads As System.Threading.Thread = Nothing
+    Dim ClearThread As System.Threading.Thread = Nothing
 #End Region
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -81,8 +81,8 @@ Public Class MainForm
             NowMeg.Text = "开始清理日志.."
             Application.DoEvents()
             ' ClearRun runs on its own thread so the form keeps responding during long commands.
-            Threads = New System.Threading.Thread(AddressOf ClearRun)
-            Threads.Start()
+            ClearThread = New System.Threading.Thread(AddressOf ClearRun)
+            ClearThread.Start()
         End If
     End Sub
 
@@ -122,7 +122,7 @@ Public Class MainForm
         End Try
         sqlc.Dispose()
         sqlcom.Dispose()
-        Threads.Abort()
+        ClearThread.Abort()
     End Sub
 
     Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click

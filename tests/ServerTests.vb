@@ -43,7 +43,7 @@ Public Class ServerTests
         f.BeginInvoke(New MethodInvoker(AddressOf f.Button2.PerformClick))
         Assert.StartsWith("数据库日志清理所需时间", Ui.CloseMessage())
         Dim message = Ui.CloseMessage()
-        CType(GetType(MainForm).GetField("Threads", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Thread).Join(10000)
+        CType(GetType(MainForm).GetField("ClearThread", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Thread).Join(10000)
         Return message
     End Function
 
