@@ -15,10 +15,10 @@ Public Class MainForm
 
 #Region "全局变量"
     ''' <summary>
-    ''' SqlConns is used for Windows login and SqlConnFormat for SQL login. SqlConn holds the string
-    ''' last built.
+    ''' WindowsConnFormat is used for Windows login and SqlConnFormat for SQL login. SqlConn holds
+    ''' the string last built.
     ''' </summary>
-    Dim SqlConns As String = "Persist Security Info=False;Integrated Security=SSPI;server={0};"
+    Dim WindowsConnFormat As String = "Persist Security Info=False;Integrated Security=SSPI;server={0};"
     Dim SqlConnFormat As String = "Server={0};User id={1};Pwd={2};"
     Dim SqlConn As String = "Server={0};User id={1};Pwd={2};"
     Dim ClearThread As System.Threading.Thread = Nothing
@@ -30,7 +30,7 @@ Public Class MainForm
         Button1.Enabled = False
         Button2.Enabled = False
         If sqlyw.Checked = True Then
-            SqlConn = String.Format(SqlConns, sqlhost.Text)
+            SqlConn = String.Format(WindowsConnFormat, sqlhost.Text)
         Else
             SqlConn = String.Format(SqlConnFormat, sqlhost.Text, sqluser.Text, sqlpass.Text)
         End If
@@ -92,7 +92,7 @@ Public Class MainForm
         Dim DbName As String = Nothing
         Me.Invoke(New MethodInvoker(Sub()
                                         If sqlyw.Checked = True Then
-                                            SqlConn = String.Format(SqlConns, sqlhost.Text)
+                                            SqlConn = String.Format(WindowsConnFormat, sqlhost.Text)
                                         Else
                                             SqlConn = String.Format(SqlConnFormat, sqlhost.Text, sqluser.Text, sqlpass.Text)
                                         End If
