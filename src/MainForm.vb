@@ -41,12 +41,12 @@ Public Class MainForm
                 sqlc.Open()
                 sqlc.ChangeDatabase("master")
                 Dim SqlR As SqlDataReader = SqlComm.ExecuteReader()
-                Dim Names As String
+                Dim DbName As String
                 Do While SqlR.Read()
-                    Names = SqlR("name")
-                    If Not Names Is Nothing Then
+                    DbName = SqlR("name")
+                    If Not DbName Is Nothing Then
                         ' System and sample databases are left out of the list.
-                        If Names = "master" Or Names = "msdb" Or Names = "tempdb" Or Names = "model" Or Names = "Northwind" Or Names = "pubs" Then Else SqlList.Items.Add(Names)
+                        If DbName = "master" Or DbName = "msdb" Or DbName = "tempdb" Or DbName = "model" Or DbName = "Northwind" Or DbName = "pubs" Then Else SqlList.Items.Add(DbName)
                     End If
                 Loop
                 sqlc.Close()
@@ -60,8 +60,8 @@ Public Class MainForm
             Else
                 MessageBox.Show("数据库连接成功!暂无可用数据库目录!")
             End If
-        Catch ePp As Exception
-            MessageBox.Show("数据库连接失败!错误信息:" & ePp.Message.ToString())
+        Catch ex As Exception
+            MessageBox.Show("数据库连接失败!错误信息:" & ex.Message)
         End Try
         Button1.Enabled = True
     End Sub
@@ -114,8 +114,8 @@ Public Class MainForm
             sqlcom.ExecuteNonQuery()
             sqlcom.Connection.Close()
             MessageBox.Show("成功!日志清除完毕!")
-        Catch eP As Exception
-            MessageBox.Show("数据库清理日志失败,错误信息:" & eP.Message.ToString())
+        Catch ex As Exception
+            MessageBox.Show("数据库清理日志失败,错误信息:" & ex.Message)
             ' Button2 is enabled again only on failure. After success it stays off until a new
             ' login lists databases. It is changed on the form's own thread.
             Me.Invoke(New MethodInvoker(Sub() Button2.Enabled = True))
